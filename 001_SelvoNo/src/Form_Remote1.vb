@@ -788,14 +788,17 @@ Public Class Form_Remote1
             bytImport = UdpClient_Listener.Receive(RemoteClientIp)
             ' activate the next thread
             UdpListener_Run()
-            txtInfo.Text = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport))) & Chr(34)
-            Dim packettype As String = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport)))
-            If packettype.StartsWith("Art-Net") Then
-                storeArtNetpacket(bytImport)
-            Else
-                JS_Parse_NetRequest2(RemoteClientIp.Address.ToString, packettype)
+            ' the controls belong to the window's thread, so the datagram is handled there
+            Me.Invoke(New MethodInvoker(Sub()
+                txtInfo.Text = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport))) & Chr(34)
+                Dim packettype As String = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport)))
+                If packettype.StartsWith("Art-Net") Then
+                    storeArtNetpacket(bytImport)
+                Else
+                    JS_Parse_NetRequest2(RemoteClientIp.Address.ToString, packettype)
 
-            End If
+                End If
+            End Sub))
         Catch excError As Exception
             Log_Error(excError.ToString, "Network_Module", "UdpListener", False)
         End Try
@@ -993,7 +996,7 @@ Public Class Form_Remote1
             Next
 
             ' the array starts at 0, channels start at 1
-            For i = JS_DMX.MY_Lights.lights(activateLIGHTINDEX).DMX_Start To JS_DMX.MY_Lights.lights(activateLIGHTINDEX).numchans
+            For i = JS_DMX.MY_Lights.lights(activateLIGHTINDEX).DMX_Start To JS_DMX.MY_Lights.lights(activateLIGHTINDEX).DMX_Start + JS_DMX.MY_Lights.lights(activateLIGHTINDEX).numchans - 1
                 Me.dmxencoders(CInt(encoderindex)).Value = JS_DMX.DMX_Output_Levels_recived(i - 1)
                 encoderindex += 1
                 MsgBox(encoderindex & " " & JS_DMX.DMX_Output_Levels_recived(i - 1) & " " & i)

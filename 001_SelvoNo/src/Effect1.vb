@@ -1,0 +1,3 @@
+Public Class Effect1
+    Inherits System.Windows.Forms.Form
+End Class
