@@ -757,7 +757,10 @@ Public Class Form_Remote1
     Sub Start_UdpListener()
         Try
             Me.port_client.Text = CStr(ListenPort)
-            UdpClient_Listener = New System.Net.Sockets.UdpClient(ListenPort)
+            ' Mono lets sockets share a port unless told not to: the listener takes a port of its own
+            UdpClient_Listener = New System.Net.Sockets.UdpClient()
+            UdpClient_Listener.Client.SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.ReuseAddress, False)
+            UdpClient_Listener.Client.Bind(New System.Net.IPEndPoint(System.Net.IPAddress.Any, ListenPort))
             UdpClient_Listener_Thread = New System.Threading.Thread(AddressOf Me.UdpListener)
             UdpClient_Listener_Thread.Start()
 

@@ -165,7 +165,10 @@ Public Class FRM_Launchpad
     Public Sub Start_UdpListener()
         Try
             port_client.Text = CStr(ListenPort)
-            UdpClient_Listener = New UdpClient(ListenPort)
+            ' Mono lets sockets share a port unless told not to: the listener takes a port of its own
+            UdpClient_Listener = New UdpClient()
+            UdpClient_Listener.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, False)
+            UdpClient_Listener.Client.Bind(New IPEndPoint(IPAddress.Any, ListenPort))
             UdpClient_Listener_Thread = New Threading.Thread(AddressOf UdpListener)
             UdpClient_Listener_Thread.Start()
 

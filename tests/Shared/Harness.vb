@@ -6,14 +6,12 @@ Public Class Harness(Of TForm As Form)
     Implements IDisposable
     Public Form As TForm
     Public ReplyPort As Integer
-    Public ReadOnly Blocker As New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
+    ' Another program's listener on the first listen port, bound as Mono binds by default.
+    Public ReadOnly Blocker As New UdpClient(11001)
     Private ReadOnly server As New UdpClient(11000)
     Private ReadOnly replier As New UdpClient(New IPEndPoint(IPAddress.Parse("127.0.0.2"), 0))
 
     Public Sub New(ByVal create As Func(Of TForm))
-        ' The first listen port is taken without address reuse, so the program must move to the next.
-        Blocker.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, False)
-        Blocker.Bind(New IPEndPoint(IPAddress.Any, 11001))
         server.Client.ReceiveTimeout = 5000
         Dim ready As New Threading.ManualResetEvent(False)
         Dim ui As New Threading.Thread(Sub()
