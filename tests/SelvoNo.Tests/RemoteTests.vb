@@ -18,7 +18,7 @@ Public Class RemoteSession
         Return Field("dmxencoders")(index)
     End Function
 
-    Public Function Select_(ByVal ParamArray lights() As Integer) As RemoteSession
+    Public Function SelectLights(ByVal ParamArray lights() As Integer) As RemoteSession
         [Do](Sub()
                  Form.Button27.PerformClick()
                  For Each i As Integer In lights
@@ -38,7 +38,7 @@ Public Class RemoteTests
         S = session
     End Sub
 
-    ' 21 lights of five channels from channel 3 on, each channel captioned "C<channel>".
+    ' The XML that the server sends, written with the program's own classes.
     Private Shared Function Xml(ByVal value As Object) As String
         Dim writer As New IO.StringWriter
         Call New Xml.Serialization.XmlSerializer(value.GetType()).Serialize(writer, value)
@@ -55,6 +55,7 @@ Public Class RemoteTests
         Assert.Equal("GET_Lights$1.0@" & vbCr, S.GetLights)
     End Sub
 
+    ' 21 lights of five channels from channel 3 on, each channel captioned "C<channel>".
     <Fact> Sub R02_LightsArriveAsButtons()
         Dim patch As New JS_Lights With {.lights = Enumerable.Range(0, 21).Select(Function(i) New JS_Light With {.name = "Fix", .sub_id = CStr(i + 1), .DMX_Start = 3 + 5 * i, .numchans = 5}).ToArray()}
         S.Reply("Lights$1.0@" & Xml(patch))
@@ -74,14 +75,14 @@ Public Class RemoteTests
     End Sub
 
     <Fact> Sub R04_SelectingALightShowsItsLayoutAndCaptions()
-        S.Select_(20)
+        S.SelectLights(20)
         Assert.Equal(Color.Snow, S.Fader(12).BackColor)
         Assert.Equal(3D, S.Form.Tilt.Value)
         Dim captions() As TextBox = S.Field("Chanlbl")
         Assert.Equal("C103", captions(0).Text)
         Assert.Equal("C107", captions(4).Text)
         Assert.Equal("", captions(5).Text)
-        S.Select_(0)
+        S.SelectLights(0)
         Assert.Equal(Color.Green, S.Fader(0).BackColor)
         Assert.Equal(4D, S.Form.Pan.Value)
         S.Do(Sub() S.Form.Button27.PerformClick())
@@ -89,7 +90,7 @@ Public Class RemoteTests
     End Sub
 
     <Fact> Sub R05_FadersSendLevels()
-        S.Select_()
+        S.SelectLights()
         S.Do(Sub() S.Form.SoftChan.Value = 7)
         Assert.Equal("dmxsoftlevel$1@8@100" & vbCr, S.Sent(Sub()
                                                                   S.Fader(1).Value = 100
@@ -98,13 +99,13 @@ Public Class RemoteTests
         ' MouseDown sets the level but sends only for a selection.
         Assert.Equal("", S.Sent(Sub() Raise(S.Fader(2), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 13, 0))))
         Assert.Equal(255, S.Fader(2).Value)
-        S.Select_(1, 3)
+        S.SelectLights(1, 3)
         Assert.Equal("dmxsoftmulti1$1@2@2|4|@2@0" & vbCr, S.Sent(Sub() Raise(S.Fader(2), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 200, 0))))
         Assert.Equal("dmxsoftmulti1$1@2@2|4|@1@100" & vbCr, S.Sent(Sub() Raise(S.Fader(1), "OnScroll", EventArgs.Empty)))
     End Sub
 
     <Fact> Sub R06_PadMovesPanAndTilt()
-        S.Select_()
+        S.SelectLights()
         S.Do(Sub() S.Form.SoftChan.Value = 1)
         Dim sent As String = S.Sent(Sub() Raise(S.Form.Panel1, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 100, 300, 0)))
         Assert.Equal("dmxsoftlevel$1@1@100" & vbCr & "dmxsoftlevel$1@2@255" & vbCr, sent)
@@ -129,7 +130,7 @@ Public Class RemoteTests
         Dim cue5 As Button = S.Form.Panel_Cues.Controls.OfType(Of Button)().First(Function(b) b.Text = "5" AndAlso b.Left > 0)
         Dim press As Action = Sub() Raise(cue5, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
         Assert.Equal("cue_mem$5" & vbCr, S.Sent(press))
-        S.Select_(1)
+        S.SelectLights(1)
         Assert.Contains("Check_HotCueExist$1@88", S.Sent(Sub()
                                                               S.Form.CheckBox1.Checked = True
                                                               S.Form.Radio_Rec.Checked = True
@@ -155,7 +156,7 @@ Public Class RemoteTests
     End Sub
 
     <Fact> Sub R11_ArtNetLevelsReachTheFaders()
-        S.Select_(1)
+        S.SelectLights(1)
         Assert.Equal("GET_DMX_Values$@" & vbCr, S.Sent(Sub() S.Form.Button1.PerformClick()))
         Dim packet(18 + 511) As Byte
         Encoding.ASCII.GetBytes("Art-Net").CopyTo(packet, 0)
