@@ -195,6 +195,7 @@ Public Class Form_Remote1
             End With
 
             Controls.Add(dmxencoders(a))
+            dmxencoders(a).BringToFront()
 
             AddHandler dmxencoders(a).Scroll, AddressOf dmx_level_trackbar
             AddHandler dmxencoders(a).MouseDown, AddressOf dmxlevel_MouseDown
@@ -216,6 +217,7 @@ Public Class Form_Remote1
                 .ReadOnly = True
             End With
             Controls.Add(Chanlbl(a))
+            Chanlbl(a).BringToFront()
 
 
 

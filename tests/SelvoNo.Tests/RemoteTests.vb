@@ -85,6 +85,10 @@ Public Class RemoteTests
         S.SelectLights(0)
         Assert.Equal(Color.Green, S.Fader(0).BackColor)
         Assert.Equal(4D, S.Form.Pan.Value)
+        ' The first fader and its caption box lie over the cue panel, not under it.
+        Dim onTop As Func(Of Control, Boolean) = Function(c) S.Form.GetChildAtPoint(New Point(c.Left + c.Width \ 2, c.Top + c.Height \ 2)) Is c
+        Assert.True(onTop(S.Fader(0)))
+        Assert.True(onTop(captions(0)))
         S.Do(Sub() S.Form.Button27.PerformClick())
         Assert.False(S.Light(0).Checked)
     End Sub
