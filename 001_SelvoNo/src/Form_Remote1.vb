@@ -275,7 +275,7 @@ Public Class Form_Remote1
 
         On Error Resume Next
         colorcount(Int32.Parse(cuebtn.Tag)) += 1
-        cuebtn.BackColor = Color.FromArgb(CInt(colorcount(Int32.Parse(cuebtn.Tag)) * 16), 1, 255, 255)
+        cuebtn.BackColor = Color.FromArgb(Math.Min(255, CInt(colorcount(Int32.Parse(cuebtn.Tag)) * 16)), 1, 255, 255)
     End Sub
     Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
         Dim drawpen As Pen
@@ -787,6 +787,8 @@ Public Class Form_Remote1
     ' UDP Listener
     Public Sub UdpListener()
         Dim bytImport() As Byte
+        ' each listener thread keeps its own sender, so the next thread's receive cannot change it
+        Dim RemoteClientIp As New System.Net.IPEndPoint(System.Net.IPAddress.Any, 0)
 
         Try
 
@@ -991,8 +993,9 @@ Public Class Form_Remote1
         ' If this remote tool is active and the DMX listener is not on, no feedback will be seen
         ' on the encoders and preset buttons when you change them.
         Try
-
-            For i = 0 To 511
+            ' only an ArtDmx packet (OpCode 0x5000, low byte first) carries levels, as many as it holds
+            If input(8) <> 0 Or input(9) <> &H50 Then Exit Sub
+            For i = 0 To Math.Min(511, input.Length - 19)
                 ' DMX Levels in the Art-Net start at 18 in the packet.
                 ' to access these levels in the array we have to add 18.
 
@@ -1004,7 +1007,7 @@ Public Class Form_Remote1
             For i = JS_DMX.MY_Lights.lights(activateLIGHTINDEX).DMX_Start To JS_DMX.MY_Lights.lights(activateLIGHTINDEX).DMX_Start + JS_DMX.MY_Lights.lights(activateLIGHTINDEX).numchans - 1
                 Me.dmxencoders(CInt(encoderindex)).Value = JS_DMX.DMX_Output_Levels_recived(i - 1)
                 encoderindex += 1
-                MsgBox(encoderindex & " " & JS_DMX.DMX_Output_Levels_recived(i - 1) & " " & i)
+                Debug.Print(encoderindex & " " & JS_DMX.DMX_Output_Levels_recived(i - 1) & " " & i)
             Next
 
         Catch ex As Exception

@@ -156,6 +156,7 @@ Public Class FRM_Launchpad
             MsgBox(devName.ToString)
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -196,6 +197,8 @@ Public Class FRM_Launchpad
     End Sub
 
     Public Sub UdpListener()
+        ' each listener thread keeps its own sender, so the next thread's receive cannot change it
+        Dim RemoteClientIp As New IPEndPoint(IPAddress.Any, 0)
         Try
             Dim ReceiveBytes As Byte() = UdpClient_Listener.Receive(RemoteClientIp)
             UdpListener_Run()

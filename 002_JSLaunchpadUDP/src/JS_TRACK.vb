@@ -52,8 +52,8 @@ Public Class JS_TRACK
         sData = sData.Substring(0, sData.Length - 2)
 
 
-        ' Any other return value leaves Response unchanged from the previous check.
-        Select Case Application.ProductVersion.CompareTo(sData)
+        ' The versions are compared as numbers; build metadata after "+" takes no part in it.
+        Select Case New Version(Application.ProductVersion.Split("+"c)(0)).CompareTo(New Version(sData))
             Case 1
                 Response = "You have a Stable Beta Release"
             Case 0

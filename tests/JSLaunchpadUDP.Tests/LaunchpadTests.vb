@@ -1,6 +1,7 @@
 Public Class LaunchpadSession
     Inherits Harness(Of FRM_Launchpad)
-    Public Shared Answer As String = Application.ProductVersion
+    ' In this runner the program's version is the runner's own, 2.9.3 with build metadata after "+".
+    Public Shared Answer As String = Application.ProductVersion.Split("+"c)(0)
     Public Shared Query As String
     Public Shared ReadOnly Tracker As TcpListener = StartTracker()
     Public Shared ReadOnly Pad As New Concurrent.BlockingCollection(Of String)
@@ -120,10 +121,11 @@ Public Class LaunchpadTests
 
     <Fact> Sub Rule_UpdateCheckAnswers()
         Dim check As MethodInfo = GetType(FRM_Launchpad).GetMethod("start_Version_Check", BindingFlags.NonPublic Or BindingFlags.Instance)
-        LaunchpadSession.Answer = Application.ProductVersion & "1"
+        ' 2.10 is newer than 2.9 as a number, though not as text.
+        LaunchpadSession.Answer = "2.10.0"
         check.Invoke(S.Form, Nothing)
         Assert.Equal("Newer Version Available", Lbl_upgrade1)
-        LaunchpadSession.Answer = "0"
+        LaunchpadSession.Answer = "0.9"
         check.Invoke(S.Form, Nothing)
         Assert.Equal("You have a Stable Beta Release", Lbl_upgrade1)
         LaunchpadSession.Tracker.Stop()

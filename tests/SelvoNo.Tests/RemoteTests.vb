@@ -147,10 +147,12 @@ Public Class RemoteTests
 
     <Fact> Sub R09_CueExistenceColoursTheButtons()
         Assert.Equal("Check_HotCueExist$1@88" & vbCr, S.Sent(Sub() S.Form.Button2.PerformClick()))
-        S.Reply("FileExist$True@3")
-        S.Reply("FileExist$False@4")
+        ' The server answers all 88 at once: odd cues exist, even ones don't.
+        For n As Integer = 1 To 88
+            S.Reply("FileExist$" & (n Mod 2 = 1) & "@" & n)
+        Next
         Dim cues As Button() = S.Field("ChanBtn")
-        Assert.True(S.Until(Function() cues(2).BackColor = Color.Green AndAlso cues(3).BackColor = Color.Red))
+        Assert.True(S.Until(Function() Enumerable.Range(0, 88).All(Function(i) cues(i).BackColor = If(i Mod 2 = 0, Color.Green, Color.Red))))
     End Sub
 
     <Fact> Sub R10_Blackout()
@@ -159,21 +161,32 @@ Public Class RemoteTests
         Assert.Equal("blackoutTOGGLE$" & vbCr, S.Sent(Sub() S.Form.Button24.PerformClick()))
     End Sub
 
+    ' An Art-Net packet: the opcode's high byte at 9, the length at 16-17, then that many levels counting up from first.
+    Private Shared Function ArtNet(ByVal opcode As Byte, ByVal channels As Integer, ByVal first As Integer) As Byte()
+        Dim packet(17 + channels) As Byte
+        Encoding.ASCII.GetBytes("Art-Net").CopyTo(packet, 0)
+        packet(9) = opcode
+        packet(16) = CByte(channels \ 256)
+        packet(17) = CByte(channels Mod 256)
+        For i As Integer = 0 To channels - 1
+            packet(18 + i) = CByte((first + i) Mod 200)
+        Next
+        Return packet
+    End Function
+
     <Fact> Sub R11_ArtNetLevelsReachTheFaders()
         S.SelectLights(1)
         Assert.Equal("GET_DMX_Values$@" & vbCr, S.Sent(Sub() S.Form.Button1.PerformClick()))
-        Dim packet(18 + 511) As Byte
-        Encoding.ASCII.GetBytes("Art-Net").CopyTo(packet, 0)
-        For i As Integer = 0 To 511
-            packet(18 + i) = CByte(i Mod 200)
-        Next
-        S.Reply(packet)
-        For i As Integer = 1 To 5
-            Assert.Equal(i & " " & (6 + i) & " " & (7 + i), S.DismissMessageBox())
-        Next
-        Assert.Equal(199, DMX_Output_Levels_recived(199))
+        S.Reply(ArtNet(&H50, 512, 0))
         Assert.True(S.Until(Function() S.Fader(4).Value = 11))
         Assert.Equal(7, S.Fader(0).Value)
+        Assert.Equal(199, DMX_Output_Levels_recived(199))
+        ' A poll reply carries no levels and a shorter packet sets the channels it holds, with no message box.
+        S.Reply(ArtNet(&H21, 221, 50))
+        S.Reply(ArtNet(&H50, 24, 100))
+        Assert.True(S.Until(Function() S.Fader(4).Value = 111))
+        Assert.Equal(100, DMX_Output_Levels_recived(100))
+        Assert.False(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "MessageBoxForm"))
     End Sub
 
     <Fact> Sub R12_SendAnyText()
