@@ -3,7 +3,6 @@ Imports System.ComponentModel
 Public Class Form_Remote1
 
     Public UdpClient_Listener As System.Net.Sockets.UdpClient
-    Public RemoteClientIp As New System.Net.IPEndPoint(System.Net.IPAddress.Any, 0)
     Public UdpClient_Listener_Thread As System.Threading.Thread
     Private GLOIP As System.Net.IPAddress
     Private GLO_PORTserver As Integer

@@ -9,7 +9,6 @@ Public Class FRM_Launchpad
     Dim outenabled As Boolean = False
     Public track_Thread As Threading.Thread
     Public UdpClient_Listener As UdpClient
-    Public RemoteClientIp As IPEndPoint = New IPEndPoint(IPAddress.Any, 0)
     Public UdpClient_Listener_Thread As Threading.Thread
 
     Private Sub FRM_Launchpad_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
