@@ -102,7 +102,7 @@ Public Class Form_Remote1
                 .Top += b * buttonsize
                 .Size = New Size(buttonsize, buttonsize)
                 .TabIndex = ChanCount
-                .Text = CInt(b + 1)
+                .Text = b + 1
                 .Tag = b + 1
                 .BackColor = Color.DarkBlue
                 .ForeColor = Color.White
@@ -117,7 +117,7 @@ Public Class Form_Remote1
                     .Top += b * buttonsize
                     .Size = New Size(buttonsize, buttonsize)
                     .TabIndex = ChanCount
-                    .Text = CInt(ChanCount + 1)
+                    .Text = ChanCount + 1
                     .Tag = ChanCount
 
                 End With
@@ -142,7 +142,7 @@ Public Class Form_Remote1
                 .Top += b * buttonsize
                 .Size = New Size(buttonsize, buttonsize)
                 .TabIndex = ChanCount
-                .Text = CInt(b + 1 + 24)
+                .Text = b + 1 + 24
                 .Tag = b + 1
                 .BackColor = Color.DarkBlue
                 .ForeColor = Color.White
@@ -157,7 +157,7 @@ Public Class Form_Remote1
                     .Top += b * buttonsize
                     .Size = New Size(buttonsize, buttonsize)
                     .TabIndex = ChanCount
-                    .Text = CInt(ChanCount + 1)
+                    .Text = ChanCount + 1
                     .Tag = ChanCount
 
                 End With
@@ -179,16 +179,16 @@ Public Class Form_Remote1
         For a = 0 To across
             dmxencoders(a) = New TrackBar
             With dmxencoders(a)
-                .BackColor = Color.FromArgb(CInt(255), CInt(128), CInt(128))
-                .LargeChange = CInt(1)
-                .Maximum = CInt(255)
+                .BackColor = Color.FromArgb(255, 128, 128)
+                .LargeChange = 1
+                .Maximum = 255
                 .Orientation = Orientation.Vertical
                 .Size = New Size(42, 150)
-                .TickFrequency = CInt(26)
+                .TickFrequency = 26
                 .TickStyle = TickStyle.Both
-                .Value = CInt(255)
+                .Value = 255
                 .Location = New Point(448, 249)
-                .Left += CInt(a * 42)
+                .Left += a * 42
                 .TabIndex = chancounteencoders
                 .Tag = a + 1
             End With
@@ -201,9 +201,9 @@ Public Class Form_Remote1
 
             Chanlbl(a) = New TextBox
             With Chanlbl(a)
-                .BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+                .BackColor = System.Drawing.Color.FromArgb(192, 255, 255)
                 .BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-                .Font = New System.Drawing.Font("Arial Narrow", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+                .Font = New System.Drawing.Font("Arial Narrow", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 0)
 
                 .Location = New System.Drawing.Point(448, 229)
                 .Left = dmxencoders(a).Left
@@ -237,12 +237,12 @@ Public Class Form_Remote1
     Private Sub dmxlevel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim chantrack As TrackBar
         Dim DMXbyte As Byte
-        Dim DMX As Integer = CInt(e.Y)
+        Dim DMX As Integer = e.Y
         Select Case DMX
-            Case Is > CInt(13 + 123)
-                DMXbyte = CByte(0)
-            Case Is < CInt(13)
-                DMXbyte = CByte(255)
+            Case Is > 13 + 123
+                DMXbyte = 0
+            Case Is < 13
+                DMXbyte = 255
             Case Else
                 DMXbyte = CByte(255 - ((DMX - 13) / 123 * 255))
         End Select
@@ -274,7 +274,7 @@ Public Class Form_Remote1
 
         On Error Resume Next
         colorcount(Int32.Parse(cuebtn.Tag)) += 1
-        cuebtn.BackColor = Color.FromArgb(Math.Min(255, CInt(colorcount(Int32.Parse(cuebtn.Tag)) * 16)), 1, 255, 255)
+        cuebtn.BackColor = Color.FromArgb(Math.Min(255, colorcount(Int32.Parse(cuebtn.Tag)) * 16), 1, 255, 255)
     End Sub
     Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
         Dim drawpen As Pen
@@ -529,10 +529,10 @@ Public Class Form_Remote1
 
             On Error Resume Next
 
-            Dim dmxstart = CInt(JS_DMX.MY_Lights.lights(CInt(lightbtn.Tag)).DMX_Start)
+            Dim dmxstart = JS_DMX.MY_Lights.lights(CInt(lightbtn.Tag)).DMX_Start
 
             Dim j As Int16
-            For j = CShort(0) To CShort(JS_DMX.MY_Lights.lights(CInt(lightbtn.Tag)).numchans - 1)
+            For j = 0 To CShort(JS_DMX.MY_Lights.lights(CInt(lightbtn.Tag)).numchans - 1)
                 Chanlbl(j).Text = JS_DMX.S_captions2(j + dmxstart)
             Next
             For j = j To 13
@@ -550,7 +550,7 @@ Public Class Form_Remote1
         Dim selectedlights As Integer = 0
         For a = 0 To lightbuttoncount - 1
             If lightbutton(a).Checked Then
-                groupstring &= CInt(a + 1) & "|"
+                groupstring &= (a + 1) & "|"
                 selectedlights += 1
             End If
         Next
@@ -601,7 +601,7 @@ Public Class Form_Remote1
 
             'create a numeric variable to hold the port on which the 
             'server is listening
-            GLO_PORTserver = "6454"
+            GLO_PORTserver = 6454
 
             'set the UdpClient's connection to that defined in the 
             'IPAddress and port specified
@@ -945,17 +945,17 @@ Public Class Form_Remote1
     End Sub
 
     Private Sub Button8_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button8.Click
-        draw_box1(CInt(42 * 3), CInt(42 * 3), CInt(107), CInt(30 * 2), Color.Gray, False)
-        draw_box1(CInt(42), CInt(30), CInt(42), CInt(30), Color.Teal)
-        draw_box1(CInt(207), CInt(30), CInt(42), CInt(30), Color.Teal)
-        draw_box1(CInt(80), CInt(30), CInt(42), CInt(30), Color.Orange)
-        draw_box1(CInt(165), CInt(30), CInt(42), CInt(30), Color.Red)
+        draw_box1(42 * 3, 42 * 3, 107, 30 * 2, Color.Gray, False)
+        draw_box1(42, 30, 42, 30, Color.Teal)
+        draw_box1(207, 30, 42, 30, Color.Teal)
+        draw_box1(80, 30, 42, 30, Color.Orange)
+        draw_box1(165, 30, 42, 30, Color.Red)
 
 
-        draw_box1(CInt(42), CInt(225), CInt(42), CInt(30), Color.Teal)
-        draw_box1(CInt(207), CInt(225), CInt(42), CInt(30), Color.Teal)
-        draw_box1(CInt(80), CInt(225), CInt(42), CInt(30), Color.Orange)
-        draw_box1(CInt(165), CInt(225), CInt(42), CInt(30), Color.Red)
+        draw_box1(42, 225, 42, 30, Color.Teal)
+        draw_box1(207, 225, 42, 30, Color.Teal)
+        draw_box1(80, 225, 42, 30, Color.Orange)
+        draw_box1(165, 225, 42, 30, Color.Red)
 
     End Sub
 
@@ -964,14 +964,14 @@ Public Class Form_Remote1
         Dim graphicsObject As System.Drawing.Graphics = Panel1.CreateGraphics()
         drawpen = New Pen(Color)
 
-        graphicsObject.DrawRectangle(drawpen, New System.Drawing.Rectangle(CType((cx - cpan), Short), CType((cy - ctilt), Short), CInt(cpan * 2), CInt(ctilt * 2)))
+        graphicsObject.DrawRectangle(drawpen, New System.Drawing.Rectangle(cx - cpan, cy - ctilt, cpan * 2, ctilt * 2))
         If drawcross = True Then
-            graphicsObject.DrawLine(drawpen, CInt(cx - cpan), CInt(cy - ctilt), CInt(cx + cpan), CInt(cy + ctilt))
-            graphicsObject.DrawLine(drawpen, CInt(cx + cpan), CInt(cy - ctilt), CInt(cx - cpan), CInt(cy + ctilt))
+            graphicsObject.DrawLine(drawpen, cx - cpan, cy - ctilt, cx + cpan, cy + ctilt)
+            graphicsObject.DrawLine(drawpen, cx + cpan, cy - ctilt, cx - cpan, cy + ctilt)
         End If
         'centreline
-        graphicsObject.DrawLine(drawpen, CInt(cx), CInt(cy - ctilt), CInt(cx), CInt(cy + ctilt))
-        graphicsObject.DrawLine(drawpen, CInt(cx - cpan), CInt(cy), CInt(cx + cpan), CInt(cy))
+        graphicsObject.DrawLine(drawpen, cx, cy - ctilt, cx, cy + ctilt)
+        graphicsObject.DrawLine(drawpen, cx - cpan, cy, cx + cpan, cy)
 
         drawpen.Dispose()
         graphicsObject.Dispose()
