@@ -58,8 +58,7 @@ Public Class Form_Remote1
 
             bytCommand = System.Text.Encoding.ASCII.GetBytes(txtMessage.Text)
 
-            'make a note of the number of bytes sent
-            Dim intSent As Integer = udpClient.Send(bytCommand, bytCommand.Length)
+            udpClient.Send(bytCommand, bytCommand.Length)
 
         Catch excError As Exception
             txtInfo.Text = txtInfo.Text & vbNewLine & excError.Message
@@ -623,7 +622,7 @@ Public Class Form_Remote1
 
             bytCommand(11) = &H0
             'send the message 
-            Dim intSent As Integer = udpClient.Send(bytCommand, bytCommand.Length)
+            udpClient.Send(bytCommand, bytCommand.Length)
 
         Catch excError As Exception
 
@@ -635,7 +634,6 @@ Public Class Form_Remote1
     Sub SEND_server_poll()
 
         Try
-            Dim intSent As Integer
             GLOIP = System.Net.IPAddress.Parse("255.255.255.255")
 
             'create a numeric variable to hold the port on which the 
@@ -649,7 +647,7 @@ Public Class Form_Remote1
             bytCommand = System.Text.Encoding.ASCII.GetBytes("SERVER.PING$" & JS_DMX.MY_Lights.Version & "@" & CStr(ListenPort) & vbCr)
 
             'send the message 
-            intSent = udpClient.Send(bytCommand, bytCommand.Length)
+            udpClient.Send(bytCommand, bytCommand.Length)
 
         Catch excError As Exception
 

@@ -20,7 +20,7 @@ Public Class FRM_Launchpad
         Me.Text = Me.Text & " V" & Application.ProductVersion
 
         Dim mysw As IO.StreamWriter = IO.File.CreateText("js_Launchpad_udp_version.txt")
-        mysw.Write(Application.ProductVersion.ToString)
+        mysw.Write(Application.ProductVersion)
         mysw.Flush()
         mysw.Close()
 
@@ -149,10 +149,7 @@ Public Class FRM_Launchpad
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
 
         Try
-            Dim devName As String
-            devName = OutputDeviceBase.GetDeviceCapabilities(0).name
-
-            MsgBox(devName.ToString)
+            MsgBox(OutputDeviceBase.GetDeviceCapabilities(0).name)
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -237,14 +234,12 @@ Public Class FRM_Launchpad
     Dim udpClient As UdpClient = New UdpClient
 
     Public Sub SEND_server_poll_MIDI()
-        Dim ret As Integer
-
         Try
             GLOIP = IPAddress.Parse("255.255.255.255")
             GLO_PORTserver = CType(txtPort.Text, Integer)
             udpClient.Connect(GLOIP, GLO_PORTserver)
             bytCommand = System.Text.Encoding.ASCII.GetBytes("SERVER.PING.MIDI$1.0@" & ListenPort & vbCr)
-            ret = udpClient.Send(bytCommand, bytCommand.Length)
+            udpClient.Send(bytCommand, bytCommand.Length)
         Catch e As Exception
             MsgBox(e.ToString())
         End Try
@@ -273,7 +268,7 @@ Public Class FRM_Launchpad
             GLO_PORTserver = CType(txtPort.Text, Integer)
             udpClient.Connect(GLOIP, GLO_PORTserver)
             bytCommand = System.Text.Encoding.ASCII.GetBytes(mystring)
-            Dim ret As Integer = udpClient.Send(bytCommand, bytCommand.Length)
+            udpClient.Send(bytCommand, bytCommand.Length)
         Catch ex As Exception
             txtInfo.Text = txtInfo.Text & vbNewLine & ex.Message
         End Try

@@ -30,12 +30,12 @@ Public Class JS_TRACK
         pcname = STR_ComputerName
 
 
-        MyURL = TrackAppURL & Application.ProductVersion.ToString
+        MyURL = TrackAppURL & Application.ProductVersion
         MyURL = MyURL & "&PCNAME=" & STR_ComputerName
         MyURL = MyURL & "&OS_Version=" & STR_OSVersion
         ' getlocalip returns the whole "&CLIENTIP=" parameter, so it is appended without a name.
         MyURL = MyURL & getlocalip()
-        MyURL = MyURL & "&app_path=" & Application.StartupPath.ToString
+        MyURL = MyURL & "&app_path=" & Application.StartupPath
 
     End Sub
 
