@@ -79,33 +79,33 @@ Public Class FRM_Launchpad
 
     Private Sub Write_JSLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         If outenabled = True Then
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 0, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 1, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 2, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 3, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 4, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 18, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 34, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 50, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 66, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 65, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 64, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 48, 3))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 119, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 118, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 117, 48))     'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 116, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 103, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 87, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 86, 48))     'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 85, 48))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 0, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 1, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 2, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 3, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 4, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 18, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 34, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 50, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 66, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 65, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 64, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 48, Launchpad_LED.red_full))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 119, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 118, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 117, Launchpad_LED.green_full))     'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 116, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 103, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 87, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 86, Launchpad_LED.green_full))     'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 85, Launchpad_LED.green_full))    'SELVEREN
 
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 84, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 68, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 52, 48))     'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 53, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 54, 48))    'SELVEREN
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 55, 48))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 84, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 68, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 52, Launchpad_LED.green_full))     'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 53, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 54, Launchpad_LED.green_full))    'SELVEREN
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 55, Launchpad_LED.green_full))    'SELVEREN
 
         End If
 
@@ -117,32 +117,32 @@ Public Class FRM_Launchpad
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If outenabled = True Then
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 0, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 1, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 2, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 3, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 4, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 18, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 34, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 50, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 66, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 65, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 64, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 48, 0))    'NONE    
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 119, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 118, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 117, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 116, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 103, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 87, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 86, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 85, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 84, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 68, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 52, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 53, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 54, 0))
-            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 55, 0))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 0, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 1, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 2, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 3, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 4, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 18, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 34, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 50, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 66, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 65, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 64, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 48, Launchpad_LED.Off))    'NONE    
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 119, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 118, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 117, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 116, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 103, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 87, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 86, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 85, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 84, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 68, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 52, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 53, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 54, Launchpad_LED.Off))
+            midiOut.Send(New ChannelMessage(ChannelCommand.NoteOn, 0, 55, Launchpad_LED.Off))
         End If
     End Sub
 
@@ -335,7 +335,7 @@ Public Class FRM_Launchpad
     Public Sub Midi_OUT1(ByVal COMMAND As Byte, ByVal Data1 As Byte, ByVal Data2 As Byte)
         Try
             If outenabled = True Then
-                midiOut.Send(New ChannelMessage(COMMAND, 0, CInt(Data1), CInt(Data2)))
+                midiOut.Send(New ChannelMessage(COMMAND, 0, Data1, Data2))
             End If
         Catch ex As Exception
             System.Console.Write("MIDI OUT ERROR" & ex.ToString)
