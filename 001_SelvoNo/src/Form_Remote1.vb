@@ -772,7 +772,7 @@ Public Class Form_Remote1
             End If
         End Try
     End Sub
-    Public Sub Stop_UpdListener()
+    Public Sub Stop_UdpListener()
         Try
             UdpClient_Listener_Thread.Abort()
             UdpClient_Listener.Close()
@@ -815,7 +815,7 @@ Public Class Form_Remote1
 
     End Sub
 
-    Private Sub UPD1Port_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPort.TextChanged
+    Private Sub txtPort_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPort.TextChanged
 
         On Error Resume Next
 
@@ -1081,8 +1081,8 @@ Public Class Form_Remote1
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim test As New Effect1
-        test.Show()
+        Dim effect As New Effect1
+        effect.Show()
     End Sub
 
 End Class

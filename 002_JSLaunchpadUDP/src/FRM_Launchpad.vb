@@ -32,7 +32,7 @@ Public Class FRM_Launchpad
         SEND_server_poll_MIDI()
     End Sub
 
-    Private Sub mdChild_MIDI_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FRM_Launchpad_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         midiIn.StopRecording()
         midiIn.Close()
@@ -181,7 +181,7 @@ Public Class FRM_Launchpad
         End Try
     End Sub
 
-    Public Sub Stop_UpdListener()
+    Public Sub Stop_UdpListener()
 
         Try
             UdpClient_Listener_Thread.Abort()
@@ -221,7 +221,7 @@ Public Class FRM_Launchpad
 #End Region
 
 
-    Private Sub UPD1Port_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPort.TextChanged
+    Private Sub txtPort_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPort.TextChanged
         On Error Resume Next
         ServerPort = txtPort.Text
     End Sub
