@@ -262,12 +262,12 @@ Public Class Form_Remote1
         Dim cuebtn As Button = sender
 
         If CUEMODE = CUE_MODETPYE._RECCUE_selective Then
-            txtMessage.Text = "Record_selective$1@" & detect_selected() & "@" & CInt(cuebtn.Tag) + 1 & Chr(13)
+            txtMessage.Text = "Record_selective$1@" & detect_selected() & "@" & CInt(cuebtn.Tag) + 1 & vbCr
             Send_DATA()
             Radio_Run.Checked = True
             Exit Sub
         ElseIf CUEMODE = CUE_MODETPYE._PLAYCUE Then
-            txtMessage.Text = "cue_mem$" & CInt(cuebtn.Tag) + 1 & Chr(13)
+            txtMessage.Text = "cue_mem$" & CInt(cuebtn.Tag) + 1 & vbCr
             Send_DATA()
         End If
 
@@ -666,12 +666,12 @@ Public Class Form_Remote1
             ' so we need to split out the command data..
             action = data.Substring(0, data.IndexOf("$"))
             ' condition this substring to inculde the carrage return so it does not show up in the action_arg string
-            actionwithseperator = data.Substring(0, CStr(data).IndexOf(Chr(13)) + 1)
+            actionwithseperator = data.Substring(0, data.IndexOf(ControlChars.Cr) + 1)
 
             ' clip it off so we are left with the arguments only
             action_arg = actionwithseperator.Substring(action.Length + 1)
 
-            action_arg = action_arg.TrimEnd(Chr(13))
+            action_arg = action_arg.TrimEnd(ControlChars.Cr)
 
         Catch
             Log_Error("Incomplete network fragment recieved", "Network_Module", "Parse_NetRequest", False)
@@ -794,7 +794,7 @@ Public Class Form_Remote1
             UdpListener_Run()
             ' the controls belong to the window's thread, so the datagram is handled there
             Me.Invoke(New MethodInvoker(Sub()
-                txtInfo.Text = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport))) & Chr(34)
+                txtInfo.Text = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport))) & ControlChars.Quote
                 Dim packettype As String = (New String(System.Text.ASCIIEncoding.ASCII.GetChars(bytImport)))
                 If packettype.StartsWith("Art-Net") Then
                     storeArtNetpacket(bytImport)
